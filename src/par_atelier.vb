@@ -210,9 +210,9 @@ Public Class par_atelier
         Dim lignes As List(Of String) = File.ReadAllLines(fichierTexte, Encoding.UTF8).ToList()
         Dim indicesASupprimer As New List(Of Integer)
 
-        ' Récupère les index des éléments sélectionnés
+        ' Récupère la ligne du fichier de chaque élément sélectionné, gardée dans son Tag
         For Each Item As ListViewItem In ListView4.SelectedItems
-            indicesASupprimer.Add(Item.Index)
+            indicesASupprimer.Add(CInt(Item.Tag))
         Next
 
         ' Supprime les lignes en commençant par la fin (pour éviter les décalages)
@@ -268,10 +268,12 @@ Public Class par_atelier
                 ListView4.Columns.Add("Date", 150)
             End If
 
-            Dim lignesTriees As New List(Of Tuple(Of DateTime, String))
+            Dim lignesTriees As New List(Of Tuple(Of DateTime, String, Integer))
+            Dim numLigne As Integer = -1
 
             ' 📄 Lire les lignes du fichier
             For Each ligne As String In File.ReadAllLines(fichierTexte, Encoding.UTF8)
+                numLigne += 1
                 ligne = ligne.Trim()
                 ' Lines without "=" or with more than one "=" are skipped, so neither side may
                 ' contain "=".
@@ -303,7 +305,7 @@ Public Class par_atelier
                 ' dd/MM/yyyy, so the loop below can split it again the same way. For "Atelier
                 ' 3;fraiseuse;usiner = date;30" the periodicity column gets 30.
                 Dim affichage As String = cleCode & " = " & dateTemp.ToString("dd/MM/yyyy") & ";" & value_date
-                lignesTriees.Add(New Tuple(Of DateTime, String)(dateTemp, affichage))
+                lignesTriees.Add(New Tuple(Of DateTime, String, Integer)(dateTemp, affichage, numLigne))
             Next
 
             ' 🔽 Tri par date croissante
@@ -313,7 +315,7 @@ Public Class par_atelier
             ' starts at 1 after sorting.
             Dim compteur As Integer = 1
 
-            Dim ligneStat As Tuple(Of DateTime, String)
+            Dim ligneStat As Tuple(Of DateTime, String, Integer)
             For Each ligneStat In lignesTriees
                 Dim ligneTexte As String = ligneStat.Item2
                 Dim partsFinal = ligneTexte.Split("="c)
@@ -345,6 +347,7 @@ Public Class par_atelier
 
                 ' Créer un nouvel élément ListView
                 Dim item As New ListViewItem(compteur.ToString())
+                item.Tag = ligneStat.Item3
                 item.SubItems.Add(atelier)
                 item.SubItems.Add(machine)
                 item.SubItems.Add(typeEntretien)
@@ -477,8 +480,11 @@ Public Class par_atelier
             ' ✅ Liste pour stocker les lignes filtrées et triées
             Dim lignesTriees As New List(Of Tuple(Of DateTime, ListViewItem))
 
+            Dim numLigne As Integer = -1
+
             ' ✅ Lecture ligne par ligne du fichier
             For Each ligne As String In File.ReadAllLines(fichierTexte, Encoding.UTF8)
+                numLigne += 1
                 ligne = ligne.Trim()
                 If ligne = "" OrElse Not ligne.Contains("=") Then Continue For
 
@@ -519,6 +525,7 @@ Public Class par_atelier
                 ' Création d'un élément de ListView
                 ' Note: le numéro de la ligne sera ajouté plus tard
                 Dim item As New ListViewItem("0") ' Le texte ici sera modifié plus tard
+                item.Tag = numLigne
                 item.SubItems.Add(atelier)
                 item.SubItems.Add(machine)
                 item.SubItems.Add(typeEntretien)
