@@ -13,7 +13,7 @@ Public Class Form1
 
         For Each ligne As String In File.ReadAllLines(fichierTexte, Encoding.UTF8)
             Dim atelier = ligne.Split(";"c)(0).Trim()
-            If atelier <> "" AndAlso Not ComboBox1.Items.Contains(atelier) Then ComboBox1.Items.Add(atelier)
+            If ligne.Contains(";") AndAlso atelier <> "" AndAlso Not ComboBox1.Items.Contains(atelier) Then ComboBox1.Items.Add(atelier)
         Next
         If ComboBox1.Items.Count > 0 Then ComboBox1.SelectedIndex = 0
     End Sub

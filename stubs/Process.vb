@@ -4,6 +4,7 @@
 Public Class Process
     Inherits System.Diagnostics.Process
 
+    ''' <summary>The files' ".\rapport.pdf" is given to xdg-open as "./rapport.pdf".</summary>
     Public Shared Shadows Function Start(fileName As String) As System.Diagnostics.Process
         Dim info As New ProcessStartInfo("xdg-open", """" & fileName.Replace("\"c, "/"c) & """")
         info.UseShellExecute = False

@@ -4,6 +4,7 @@ Public Class Form1Tests
     Public Sub ListeLesAteliersEtOuvreLesTroisFenetres()
         NouveauDossier("[Prochain(s) entretien(s)]" & vbLf & "Atelier 1;Tour;Vidange=" & Jour(-1),
                        "Atelier 2;Fraiseuse;Nettoyage = " & Jour(-20) & ";60" & vbLf &
+                       "ligne illisible" & vbLf &
                        "Atelier 1;Tour;Vidange = " & Jour(-30) & ";90" & vbLf &
                        "Atelier 1;Presse;Graissage = " & Jour(-10) & ";30")
         Dim principal = NouveauForm1()
