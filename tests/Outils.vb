@@ -53,15 +53,15 @@ Public Module Outils
         minuterie.Start()
     End Sub
 
-    ''' <summary>Answers the next message boxes; the function returns the texts that they showed.</summary>
-    Public Function RepondreAuMessage(reponse As DialogResult, Optional fois As Integer = 1) As Func(Of List(Of String))
+    ''' <summary>Answers the next message boxes; the list fills with the texts that they show.</summary>
+    Public Function RepondreAuMessage(reponse As DialogResult, Optional fois As Integer = 1) As List(Of String)
         Dim textes As New List(Of String)
         QuandOuverte(Function(f) f.GetType().Name = "MessageBoxForm",
                      Sub(boite)
                          textes.Add(CStr(boite.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(boite)))
                          boite.DialogResult = reponse
                      End Sub, fois)
-        Return Function() textes
+        Return textes
     End Function
 
     Public Function Ouvrir(Of T As {Form, New})() As T

@@ -55,9 +55,9 @@ Public Class ParAtelierTests
 
         File.Delete("rapport.pdf")
         Using fenetre = OuvrirSurAtelier("Atelier 3")
-            Dim message = RepondreAuMessage(DialogResult.OK)
+            Dim messages = RepondreAuMessage(DialogResult.OK)
             fenetre.Button2.PerformClick()
-            Assert.Equal({"Aucune donnée à exporter."}, message())
+            Assert.Equal({"Aucune donnée à exporter."}, messages)
         End Using
         Assert.False(File.Exists("rapport.pdf"))
     End Sub
@@ -90,7 +90,7 @@ Public Class ParAtelierTests
         Dim messages = RepondreAuMessage(DialogResult.OK, 2)
         Using fenetre = OuvrirSurAtelier(Nothing)
             Assert.Empty(Global.Reparations.My.MyProject.Forms.Form1.ComboBox1.Items)
-            Assert.Contains("Aucun enregistrement trouvé pour le moment.", messages())
+            Assert.Contains("Aucun enregistrement trouvé pour le moment.", messages)
             Assert.Empty(fenetre.ListView4.Items)
         End Using
     End Sub
