@@ -257,6 +257,9 @@ Public Class ALERTES
         ' Stocke la liste initiale non filtrée
         ListeOriginale = ListView2.Items.Cast(Of ListViewItem)().
                       Select(Function(x) CType(x.Clone(), ListViewItem)).ToList()
+        ' The designer's check of RadioButton1 ran before the snapshot existed, so its filter is
+        ' applied here.
+        FiltrerAlertesParDate()
 
     End Sub
 
@@ -479,7 +482,7 @@ Public Class ALERTES
                     ' splits into more than two parts and is ignored. The section name must match
                     ' exactly, including case and accent.
                     If morceaux.Length = 2 AndAlso morceaux(1).Trim() = "0" Then
-                        Dim cleTexte = NettoyerTexte(morceaux(0))
+                        Dim cleTexte = NettoyerTexte(String.Join("; ", morceaux(0).Split(";"c).Select(Function(p) p.Trim())))
                         entretiensInactifs.Add(cleTexte)
                     End If
                 End If
@@ -500,13 +503,13 @@ Public Class ALERTES
                 lignesFiltrées = ListeOriginale.Where(
             Function(it)
                 If it.SubItems.Count < 5 Then Return False
-                ' The key is joined with "; " and passed through NettoyerTexte, then matched by
-                ' prefix against the cleaned ini key. The ini key must use the same "; " spacing:
-                ' "Atelier 1;Presse;Graissage" cleans to "atelier 1;presse;graissage", which is
-                ' not a prefix of "atelier 1; presse; graissage". A shorter key such as "Atelier
-                ' 1; Presse" excludes every task of that machine.
+                ' The key is joined with "; " and passed through NettoyerTexte, as the ini key is
+                ' once its parts are trimmed and joined the same way, so "Atelier 1;Presse;Graissage"
+                ' matches too. It matches the whole key or whole leading parts: a shorter key such
+                ' as "Atelier 1; Presse" excludes every task of that machine, while "Graissage"
+                ' does not exclude "Graissage complet".
                 Dim cleZero = NettoyerTexte($"{it.SubItems(1).Text}; {it.SubItems(2).Text}; {it.SubItems(3).Text}")
-                Return Not entretiensInactifs.Any(Function(zeroKey) cleZero.StartsWith(zeroKey))
+                Return Not entretiensInactifs.Any(Function(zeroKey) cleZero = zeroKey OrElse cleZero.StartsWith(zeroKey & ";"))
             End Function)
 
             ElseIf RadioButton2.Checked Then
@@ -518,7 +521,7 @@ Public Class ALERTES
                     Try
                         If it.SubItems.Count < 5 Then Continue For
                         Dim cleZero = NettoyerTexte($"{it.SubItems(1).Text}; {it.SubItems(2).Text}; {it.SubItems(3).Text}")
-                        If entretiensInactifs.Any(Function(zeroKey) cleZero.StartsWith(zeroKey)) Then Continue For
+                        If entretiensInactifs.Any(Function(zeroKey) cleZero = zeroKey OrElse cleZero.StartsWith(zeroKey & ";")) Then Continue For
 
                         Dim dateStr = it.SubItems(4).Text.Trim()
                         Dim dateObj As Date
@@ -553,7 +556,7 @@ Public Class ALERTES
                 ' as RadioButton1.
                 If it.SubItems.Count < 5 Then Return False
                 Dim cleZero = NettoyerTexte($"{it.SubItems(1).Text}; {it.SubItems(2).Text}; {it.SubItems(3).Text}")
-                Return Not entretiensInactifs.Any(Function(zeroKey) cleZero.StartsWith(zeroKey))
+                Return Not entretiensInactifs.Any(Function(zeroKey) cleZero = zeroKey OrElse cleZero.StartsWith(zeroKey & ";"))
             End Function)
             End If
 
@@ -648,11 +651,14 @@ Public Class ALERTES
         Dim txtFiltre As String = If(texte, "").ToLowerInvariant().Trim()
 
         ' On applique les filtres sur ListeOriginale
+        Dim dateFormats = {"dd.MM.yyyy", "d.M.yyyy", "dd/MM/yyyy", "d/M/yyyy", "dd-MM-yyyy", "d-M-yyyy"}
         filtered = ListeOriginale.Where(Function(item)
-                                            ' The text filter always starts from the whole
-                                            ' snapshot and ignores the radio buttons and date
-                                            ' pickers, so typing replaces any date filter.
+                                            ' The text filter starts from the whole snapshot and,
+                                            ' in "Choisir les dates Du-Au" mode, keeps the range
+                                            ' of the date pickers.
                                             If ligneOKFilter(item) Then Return False
+                                            Dim d As Date
+                                            If RadioButton2.Checked AndAlso Not (Date.TryParseExact(item.SubItems(4).Text.Trim(), dateFormats, CultureInfo.GetCultureInfo("fr-FR"), DateTimeStyles.None, d) AndAlso d >= DateTimePicker1.Value.Date AndAlso d <= DateTimePicker2.Value.Date) Then Return False
                                             If String.IsNullOrEmpty(txtFiltre) Then Return True
                                             ' Any column counts, including N°, Date and Retard, as
                                             ' a lowercase substring. Typing "1" keeps row 1 and

@@ -441,7 +441,8 @@ Public Class par_atelier
 
     ''' <summary>
     ''' Lists rows of the selected workshop whose date lies between the two pickers, sorted by
-    ''' ascending date. If the file is missing, it shows a message and leaves the list unchanged.
+    ''' ascending date, and keeps clones of them in ListeOriginale for the text filter. If the file
+    ''' is missing, it shows a message and leaves the list unchanged.
     ''' </summary>
     Private Sub FiltrerEntretiensParDate()
         Try
@@ -547,6 +548,7 @@ Public Class par_atelier
                 ListView4.Items.Add(ligneStat.Item2) ' Ajout de l'élément à la ListView
                 compteur += 1
             Next
+            ListeOriginale = ListView4.Items.Cast(Of ListViewItem).Select(Function(x) CType(x.Clone(), ListViewItem)).ToList()
 
             Debug.WriteLine("✅ " & ListView4.Items.Count & " entretiens trouvés pour l’atelier '" & atelierSelectionne & "' entre " & dateMin & " et " & dateMax)
 

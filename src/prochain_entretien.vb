@@ -20,7 +20,9 @@ Public Class prochain_entretien
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Try
-            Process.Start("peap.txt").Kill()
+            For Each p In Diagnostics.Process.GetProcessesByName("peap")
+                p.Kill()
+            Next
         Catch
 
         End Try
@@ -359,9 +361,10 @@ Public Class prochain_entretien
         Me.Width = 1232
         Me.Height = 672
         ' The designer already checks RadioButton1, so this raises no CheckedChanged. The list is
-        ' filled only by the call below.
+        ' filled by the call below, then RadioButton1's filter is applied to it.
         RadioButton1.Checked = True
         RafraichirListeAlertes()
+        FiltrerAlertesParDate()
     End Sub
 
     Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
@@ -569,7 +572,7 @@ Public Class prochain_entretien
                         ' Only a value of exactly "0" excludes a task. Lines with more than one
                         ' "=" fail the length check and are ignored.
                         If value = "0" Then
-                            excluded.Add(parts(0).Trim().ToLowerInvariant())
+                            excluded.Add(String.Join("; ", parts(0).Split(";"c).Select(Function(p) p.Trim())).ToLowerInvariant())
                         End If
                     End If
                 End If
@@ -600,10 +603,9 @@ Public Class prochain_entretien
                     ' A row without a date cell throws on SubItems(4) and is skipped here instead
                     ' of aborting the whole filter.
                     Try
-                        ' The key is joined with "; " (semicolon and space), so an ini key only
-                        ' matches when written that way. For example "Atelier A; Presse 2;
-                        ' Graissage=0" matches, but "Atelier A;Presse 2;Graissage=0" does not.
-                        ' FiltrerListView splits on ";" and trims each field, so it accepts both.
+                        ' The key is joined with "; " (semicolon and space), as the ini keys are
+                        ' once their parts are trimmed, so "Atelier A; Presse 2; Graissage=0" and
+                        ' "Atelier A;Presse 2;Graissage=0" both match, as in FiltrerListView.
                         Dim cle As String =
                         $"{item.SubItems(1).Text.Trim()}; {item.SubItems(2).Text.Trim()}; {item.SubItems(3).Text.Trim()}".ToLowerInvariant()
 
@@ -654,8 +656,8 @@ Public Class prochain_entretien
 
     ''' <summary>
     ''' Filters the snapshot by a lowercase substring in any column, including N° and État. Typing
-    ''' "retard" keeps every late row. The text filter ignores the radio buttons and date range and
-    ''' always starts from the full snapshot.
+    ''' "retard" keeps every late row. The text filter always starts from the full snapshot and, in
+    ''' date-range mode, keeps the range of the date pickers.
     ''' </summary>
     Private Sub FiltrerListView(texte As String)
         If ListeOriginale Is Nothing OrElse ListeOriginale.Count = 0 Then Exit Sub
@@ -700,10 +702,13 @@ Public Class prochain_entretien
 
         ' A null argument is treated as empty, and an empty filter keeps every non-excluded row.
         Dim filtre As String = If(texte, "").ToLowerInvariant().Trim()
+        Dim formats = {"dd.MM.yyyy", "d.M.yyyy", "dd/MM/yyyy", "d/M/yyyy", "dd-MM-yyyy", "d-M-yyyy"}
 
         Dim itemsToAdd As List(Of ListViewItem) = ListeOriginale _
         .Where(Function(item)
                    If estExclu(item) Then Return False
+                   Dim d As Date
+                   If RadioButton2.Checked AndAlso Not (DateTime.TryParseExact(item.SubItems(4).Text.Trim(), formats, CultureInfo.GetCultureInfo("fr-FR"), DateTimeStyles.None, d) AndAlso d >= DateTimePicker1.Value.Date AndAlso d <= DateTimePicker2.Value.Date) Then Return False
                    If String.IsNullOrEmpty(filtre) Then Return True
 
                    Return item.SubItems.Cast(Of ListViewItem.ListViewSubItem)() _

@@ -26,22 +26,29 @@ Public Class AlertesTests
         NouveauDossier("[Periodicité d'entretien]" & vbLf &
                        "Atelier 1; Presse; Graissage=30" & vbLf &
                        "Atelier 1; Tour; Vidange=0" & vbLf &
+                       "Atelier 2;Scie;Affûtage=0" & vbLf &
                        "[Prochain(s) entretien(s)]" & vbLf &
                        "Atelier 1;Presse;Graissage=" & Jour(-5) & vbLf &
                        "Atelier 1;Tour;Vidange=" & Jour(-4) & vbLf &
+                       "Atelier 1;Tour;Vidange complète=" & Jour(-4) & vbLf &
                        "Atelier 2;Fraiseuse;Nettoyage=" & Jour(-3) & vbLf &
+                       "Atelier 2;Scie;Affûtage=" & Jour(-2) & vbLf &
                        "Atelier 2;Perceuse;Contrôle=" & Jour(-1), Nothing)
         Using fenetre = Ouvrir(Of ALERTES)()
+            Dim actives = {"1|Atelier 1|Presse", "2|Atelier 1|Tour", "3|Atelier 2|Fraiseuse", "4|Atelier 2|Perceuse"}
+            Assert.Equal(actives, Lignes(fenetre.ListView2, 3))
+
             fenetre.RadioButton2.Checked = True
             fenetre.DateTimePicker1.Value = Date.Today.AddDays(-5)
             fenetre.DateTimePicker2.Value = Date.Today.AddDays(-3)
-            Assert.Equal({"1|Atelier 1|Presse", "2|Atelier 2|Fraiseuse"}, Lignes(fenetre.ListView2, 3))
+            Assert.Equal(actives.Take(3), Lignes(fenetre.ListView2, 3))
+            fenetre.TextBoxFiltre.Text = "atelier"
+            Assert.Equal(actives.Take(3), Lignes(fenetre.ListView2, 3))
 
             fenetre.RadioButton1.Checked = True
-            Assert.Equal({"1|Atelier 1|Presse", "2|Atelier 2|Fraiseuse", "3|Atelier 2|Perceuse"}, Lignes(fenetre.ListView2, 3))
-
+            Assert.Equal(actives, Lignes(fenetre.ListView2, 3))
             fenetre.TextBoxFiltre.Text = "ATELIER 1"
-            Assert.Equal({"1|Atelier 1|Presse"}, Lignes(fenetre.ListView2, 3))
+            Assert.Equal({"1|Atelier 1|Presse|Graissage", "2|Atelier 1|Tour|Vidange complète"}, Lignes(fenetre.ListView2, 4))
         End Using
     End Sub
 

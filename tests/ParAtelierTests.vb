@@ -34,6 +34,8 @@ Public Class ParAtelierTests
             fenetre.DateTimePicker1.Value = Date.Today.AddDays(-30)
             fenetre.DateTimePicker2.Value = Date.Today.AddDays(-10)
             Assert.Equal({"1|Atelier 1|Tour", "2|Atelier 1|Presse"}, Lignes(fenetre.ListView4, 3))
+            fenetre.TextBoxFiltre.Text = "atelier"
+            Assert.Equal({"1|Atelier 1|Tour", "2|Atelier 1|Presse"}, Lignes(fenetre.ListView4, 3))
 
             fenetre.RadioButton1.Checked = True
             fenetre.TextBoxFiltre.Text = "TOUR"

@@ -25,20 +25,26 @@ Public Class ProchainEntretienTests
         NouveauDossier("[Periodicité d'entretien]" & vbLf &
                        "Atelier 1; Tour; Vidange=0" & vbLf &
                        "Atelier 2; Fraiseuse; Nettoyage=60" & vbLf &
+                       "Atelier 2;Scie;Affûtage=0" & vbLf &
                        "[Prochain(s) entretien(s)]" & vbLf &
                        "Atelier 1;Presse;Graissage=" & Jour(-1) & vbLf &
                        "Atelier 1;Tour;Vidange=" & Jour(2) & vbLf &
+                       "Atelier 2;Scie;Affûtage=" & Jour(3) & vbLf &
                        "Atelier 2;Fraiseuse;Nettoyage=" & Jour(4) & vbLf &
                        "Atelier 2;Perceuse;Contrôle=" & Jour(5), Nothing)
         Using fenetre = Ouvrir(Of prochain_entretien)()
+            Dim actives = {"1|Atelier 1|Presse", "2|Atelier 2|Fraiseuse", "3|Atelier 2|Perceuse"}
+            Assert.Equal(actives, Lignes(fenetre.ListView1, 3))
+
             fenetre.RadioButton2.Checked = True
             fenetre.DateTimePicker1.Value = Date.Today.AddDays(-1)
             fenetre.DateTimePicker2.Value = Date.Today.AddDays(4)
-            Assert.Equal({"1|Atelier 1|Presse", "2|Atelier 2|Fraiseuse"}, Lignes(fenetre.ListView1, 3))
+            Assert.Equal(actives.Take(2), Lignes(fenetre.ListView1, 3))
+            fenetre.TextBoxFiltre.Text = "atelier"
+            Assert.Equal(actives.Take(2), Lignes(fenetre.ListView1, 3))
 
             fenetre.RadioButton1.Checked = True
-            Assert.Equal({"1|Atelier 1|Presse", "2|Atelier 2|Fraiseuse", "3|Atelier 2|Perceuse"}, Lignes(fenetre.ListView1, 3))
-
+            Assert.Equal(actives, Lignes(fenetre.ListView1, 3))
             fenetre.TextBoxFiltre.Text = "restant"
             Assert.Equal({"1|Atelier 2|Fraiseuse", "2|Atelier 2|Perceuse"}, Lignes(fenetre.ListView1, 3))
         End Using
