@@ -170,12 +170,12 @@ Public Class ALERTES
             ' Remplit la liste
             Dim compteur As Integer = 1
 
-            For Each e In prochains
-                Dim idxEgal = e.LastIndexOf("="c)
+            For Each entree In prochains
+                Dim idxEgal = entree.LastIndexOf("="c)
                 If idxEgal < 0 Then Continue For
 
-                Dim descr = e.Substring(0, idxEgal).Trim()
-                Dim dateStr = e.Substring(idxEgal + 1).Trim()
+                Dim descr = entree.Substring(0, idxEgal).Trim()
+                Dim dateStr = entree.Substring(idxEgal + 1).Trim()
 
                 ' Atelier, machine and type come from the first three ";" parts. Extra parts are
                 ' ignored, and fewer parts skip the line.
@@ -188,7 +188,7 @@ Public Class ALERTES
 
                 Dim dateValue As Date
                 Dim retardAffichage As String = "-"
-                Dim dansLeFutur As Boolean = False
+                Dim echeanceAtteinte As Boolean = False
 
                 If Date.TryParseExact(dateStr, dateFormats, culture, Globalization.DateTimeStyles.None, dateValue) Then
                     ' This is the number of days from the due date to today. Due three days ago
@@ -196,7 +196,7 @@ Public Class ALERTES
                     ' is not listed.
                     Dim diffJours = (Date.Today - dateValue.Date).Days
                     If diffJours >= 0 Then
-                        dansLeFutur = True
+                        echeanceAtteinte = True
                         If diffJours = 0 Then
                             retardAffichage = "Aujourd'hui"
                         ElseIf diffJours = 1 Then
@@ -210,7 +210,7 @@ Public Class ALERTES
                 ' Only dates that are today or earlier reach the list. Later dates, and dates
                 ' matching none of the formats, are left out. compteur counts only added rows, so
                 ' the numbers have no gaps.
-                If dansLeFutur Then
+                If echeanceAtteinte Then
                     Dim item As New ListViewItem(compteur.ToString())
                     item.SubItems.Add(atelier)
                     item.SubItems.Add(machine)
@@ -614,15 +614,15 @@ Public Class ALERTES
         ' lowercased parts equal the ini key parts exactly, with no NettoyerTexte cleaning and no
         ' prefix match. The two views can therefore disagree on which tasks are inactive.
         For Each ligne In IO.File.ReadAllLines("entretien.ini", Encoding.UTF8)
-            Dim l = ligne.Trim()
-            If l.StartsWith("[") AndAlso l.EndsWith("]") Then
-                sectionActuelle = l
-            ElseIf sectionActuelle = "[Periodicité d'entretien]" AndAlso l.Contains("=") Then
-                Dim m = l.Split("="c)
-                If m.Length = 2 Then
-                    Dim valeur = m(1).Trim()
+            Dim ligneNettoyee = ligne.Trim()
+            If ligneNettoyee.StartsWith("[") AndAlso ligneNettoyee.EndsWith("]") Then
+                sectionActuelle = ligneNettoyee
+            ElseIf sectionActuelle = "[Periodicité d'entretien]" AndAlso ligneNettoyee.Contains("=") Then
+                Dim morceaux = ligneNettoyee.Split("="c)
+                If morceaux.Length = 2 Then
+                    Dim valeur = morceaux(1).Trim()
                     If valeur = "0" Then
-                        Dim cle = m(0).Trim()
+                        Dim cle = morceaux(0).Trim()
                         Dim parts = cle.Split(";"c)
                         ' Keys with fewer than three ";" parts are ignored, and parts beyond the
                         ' third are not compared.
@@ -636,7 +636,7 @@ Public Class ALERTES
 
         ' === 2) Repérer les entretiens dont ‘atelier|machine|type’
         '      correspondent à une clé de la section […=0] (à exclure)
-        Dim ligneOKFilter = Function(it As ListViewItem)
+        Dim estExclu = Function(it As ListViewItem)
                                 ' This returns True for a row that matches an inactive key, and
                                 ' such rows are dropped. Rows with fewer than four sub-items
                                 ' return False and so stay in the list.
@@ -656,7 +656,7 @@ Public Class ALERTES
                                             ' The text filter starts from the whole snapshot and,
                                             ' in "Choisir les dates Du-Au" mode, keeps the range
                                             ' of the date pickers.
-                                            If ligneOKFilter(item) Then Return False
+                                            If estExclu(item) Then Return False
                                             Dim d As Date
                                             If RadioButton2.Checked AndAlso Not (Date.TryParseExact(item.SubItems(4).Text.Trim(), dateFormats, CultureInfo.GetCultureInfo("fr-FR"), DateTimeStyles.None, d) AndAlso d >= DateTimePicker1.Value.Date AndAlso d <= DateTimePicker2.Value.Date) Then Return False
                                             If String.IsNullOrEmpty(txtFiltre) Then Return True

@@ -285,26 +285,26 @@ Public Class par_atelier
                 Dim cleCode = parts(0).Trim()
                 Dim cleDate = parts(1).Trim()
 
-                Dim date_periodicite As String = ""
-                Dim value_date As String = ""
+                Dim dateToParse As String = ""
+                Dim periodicite As String = ""
 
                 If cleDate.Contains(";") Then
                     Dim sousParts = cleDate.Split(";"c)
-                    date_periodicite = sousParts(0).Trim()
-                    If sousParts.Length > 1 Then value_date = sousParts(1).Trim()
+                    dateToParse = sousParts(0).Trim()
+                    If sousParts.Length > 1 Then periodicite = sousParts(1).Trim()
                 Else
-                    date_periodicite = cleDate
+                    dateToParse = cleDate
                 End If
 
                 Dim dateTemp As DateTime
                 ' TryParse follows the current culture. A row whose date it cannot read is skipped
                 ' without notice.
-                If Not DateTime.TryParse(date_periodicite, dateTemp) Then Continue For
+                If Not DateTime.TryParse(dateToParse, dateTemp) Then Continue For
 
                 ' Rebuilds the line as "key = date;periodicity" with the date rewritten as
                 ' dd/MM/yyyy, so the loop below can split it again the same way. For "Atelier
                 ' 3;fraiseuse;usiner = date;30" the periodicity column gets 30.
-                Dim affichage As String = cleCode & " = " & dateTemp.ToString("dd/MM/yyyy") & ";" & value_date
+                Dim affichage As String = cleCode & " = " & dateTemp.ToString("dd/MM/yyyy") & ";" & periodicite
                 lignesTriees.Add(New Tuple(Of DateTime, String, Integer)(dateTemp, affichage, numLigne))
             Next
 
@@ -315,9 +315,9 @@ Public Class par_atelier
             ' starts at 1 after sorting.
             Dim compteur As Integer = 1
 
-            Dim ligneStat As Tuple(Of DateTime, String, Integer)
-            For Each ligneStat In lignesTriees
-                Dim ligneTexte As String = ligneStat.Item2
+            Dim ligneTriee As Tuple(Of DateTime, String, Integer)
+            For Each ligneTriee In lignesTriees
+                Dim ligneTexte As String = ligneTriee.Item2
                 Dim partsFinal = ligneTexte.Split("="c)
                 If partsFinal.Length <> 2 Then Continue For
 
@@ -347,7 +347,7 @@ Public Class par_atelier
 
                 ' Créer un nouvel élément ListView
                 Dim item As New ListViewItem(compteur.ToString())
-                item.Tag = ligneStat.Item3
+                item.Tag = ligneTriee.Item3
                 item.SubItems.Add(atelier)
                 item.SubItems.Add(machine)
                 item.SubItems.Add(typeEntretien)
@@ -504,10 +504,10 @@ Public Class par_atelier
                     If spl.Length > 1 Then periodicite = spl(1).Trim()
                 End If
 
-                Dim dateString As Date
+                Dim dateEntretien As Date
                 ' The same culture rule applies here, and an unreadable date drops the row.
-                If Not DateTime.TryParse(dateToParse, dateString) Then Continue For
-                If dateString < dateMin OrElse dateString > dateMax Then Continue For
+                If Not DateTime.TryParse(dateToParse, dateEntretien) Then Continue For
+                If dateEntretien < dateMin OrElse dateEntretien > dateMax Then Continue For
 
                 ' ✅ Séparer la clé 'cleCode' pour extraire les informations nécessaires
                 Dim codeParts = cleCode.Split(";"c)
@@ -531,10 +531,10 @@ Public Class par_atelier
                 item.SubItems.Add(machine)
                 item.SubItems.Add(typeEntretien)
                 item.SubItems.Add(periodicite)
-                item.SubItems.Add(dateString.ToString("dd/MM/yyyy"))
+                item.SubItems.Add(dateEntretien.ToString("dd/MM/yyyy"))
 
                 ' Ajout de l'élément (avec la date à laquelle il est trié)
-                lignesTriees.Add(New Tuple(Of DateTime, ListViewItem)(dateString, item))
+                lignesTriees.Add(New Tuple(Of DateTime, ListViewItem)(dateEntretien, item))
             Next
 
             ' ✅ Trier par date croissante
@@ -542,10 +542,10 @@ Public Class par_atelier
 
             ' ✅ Ajouter les éléments triés à la ListView
             Dim compteur As Integer = 1
-            For Each ligneStat In lignesTriees
+            For Each ligneTriee In lignesTriees
                 ' Mise à jour du compteur pour le premier élément
-                ligneStat.Item2.Text = compteur.ToString() ' Mise à jour de la première colonne
-                ListView4.Items.Add(ligneStat.Item2) ' Ajout de l'élément à la ListView
+                ligneTriee.Item2.Text = compteur.ToString() ' Mise à jour de la première colonne
+                ListView4.Items.Add(ligneTriee.Item2) ' Ajout de l'élément à la ListView
                 compteur += 1
             Next
             ListeOriginale = ListView4.Items.Cast(Of ListViewItem).Select(Function(x) CType(x.Clone(), ListViewItem)).ToList()

@@ -167,28 +167,28 @@ Public Class prochain_entretien
                 writer.WriteLine("-------------------")
 
                 ' --- 3. Itération sur la ListView ---
-                Dim Elements As ListView.ListViewItemCollection = ListView1.Items
+                Dim elements As ListView.ListViewItemCollection = ListView1.Items
 
-                For Each items As ListViewItem In Elements
+                For Each item As ListViewItem In elements
                     ' Pour chaque colonne, écrire le texte dans le fichier
-                    For Each item As ListViewItem.ListViewSubItem In items.SubItems
-                        If Len(item.Text) = 8 Then item.Text = item.Text & "             "
+                    For Each sub_item As ListViewItem.ListViewSubItem In item.SubItems
+                        If Len(sub_item.Text) = 8 Then sub_item.Text = sub_item.Text & "             "
 
-                        If Len(item.Text) = 10 Then item.Text = item.Text & "          "
+                        If Len(sub_item.Text) = 10 Then sub_item.Text = sub_item.Text & "          "
 
-                        If Len(item.Text) = 11 Then item.Text = item.Text & "         "
+                        If Len(sub_item.Text) = 11 Then sub_item.Text = sub_item.Text & "         "
 
-                        If Len(item.Text) = 12 Then item.Text = item.Text & "        "
+                        If Len(sub_item.Text) = 12 Then sub_item.Text = sub_item.Text & "        "
 
-                        If Len(item.Text) = 13 Then item.Text = item.Text & "       "
+                        If Len(sub_item.Text) = 13 Then sub_item.Text = sub_item.Text & "       "
 
-                        If Len(item.Text) = 1 Then item.Text = item.Text & "        "
+                        If Len(sub_item.Text) = 1 Then sub_item.Text = sub_item.Text & "        "
 
-                        If Len(item.Text) = 2 Then item.Text = item.Text & "        "
+                        If Len(sub_item.Text) = 2 Then sub_item.Text = sub_item.Text & "        "
 
-                        If Len(item.Text) = 3 Then item.Text = item.Text & "      "
+                        If Len(sub_item.Text) = 3 Then sub_item.Text = sub_item.Text & "      "
 
-                        writer.Write(item.Text)
+                        writer.Write(sub_item.Text)
 
                     Next
                     ' Terminer la ligne pour le formatage
