@@ -297,8 +297,6 @@ Public Class ALERTES
                 Dim fontImminent = FontFactory.GetFont("Helvetica-Bold", 9, New BaseColor(0, 128, 0))
 
                 ' Titre
-                Dim dateDuJour As String = DateTime.Now.ToString("dd MMMM yyyy", CultureInfo.GetCultureInfo("fr-FR"))
-
                 If RadioButton1.Checked Then
                     ' Mode "Tous les entretiens"
                     doc.Add(New Paragraph("🚨 ALERTE(S) ENTRETIEN(S) À PRÉVOIR RAPIDEMENT :", fontTitre))

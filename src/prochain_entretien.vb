@@ -45,7 +45,7 @@ Public Class prochain_entretien
             Dim totalItems As Integer = ListView1.Items.Count
             ' Counts only numbered lines. Blank or separator rows below do not consume a number.
             Dim currentIndex As Integer = 1
-            For i As Integer = 0 To ListView1.Items.Count - 1
+            For i As Integer = 0 To totalItems - 1
                 Dim item As ListViewItem = ListView1.Items(i)
 
                 ' --- AJOUT : Analyse de la date pour le pictogramme ---
@@ -68,7 +68,7 @@ Public Class prochain_entretien
                         extractedDateString = originalText.Substring(lastEqualsIndex + 1).Trim()
                     Else
                         ' Fallback: Attempt to find common date patterns via Regex if separator is missing
-                        Dim dateMatch As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(originalText, "\b\d{1,2}[./-]\d{1,2}[./-]\d{2,4}\b")
+                        Dim dateMatch As Match = Regex.Match(originalText, "\b\d{1,2}[./-]\d{1,2}[./-]\d{2,4}\b")
                         If dateMatch.Success Then
                             extractedDateString = dateMatch.Value
                         End If
@@ -143,7 +143,7 @@ Public Class prochain_entretien
 
             Next
         End Using
-        Process.Start("peap.txt")
+        Process.Start(filePath)
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs)
@@ -404,7 +404,6 @@ Public Class prochain_entretien
                 Dim fontFutur As Font = FontFactory.GetFont("Helvetica-Bold", 9, New BaseColor(0, 128, 0)) ' Vert foncé
 
                 ' Titre
-                Dim dateStr As String = DateTime.Now.ToString("dd MMMM yyyy", CultureInfo.GetCultureInfo("fr-FR"))
                 ' The rows always come from ListView1, so the report reflects whichever filter is
                 ' currently shown.
                 If RadioButton1.Checked = True Then
