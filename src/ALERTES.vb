@@ -602,7 +602,7 @@ Public Class ALERTES
         ListView2.BeginUpdate()
         ListView2.Items.Clear()
 
-        ' === 1) Récupérer la section [Periodicité d'entretien=0] ===
+        ' Récupérer la section [Periodicité d'entretien=0]
         ' Chaque clé ici sera de la forme "atelier-xx; machine-yy; nom entretien"
         Dim sectionActuelle = ""
         ' on repère les clés à exclure (=0)
@@ -632,7 +632,7 @@ Public Class ALERTES
             End If
         Next
 
-        ' === 2) Repérer les entretiens dont ‘atelier|machine|type’
+        ' Repérer les entretiens dont ‘atelier|machine|type’
         '      correspondent à une clé de la section […=0] (à exclure)
         Dim estExclu = Function(it As ListViewItem)
                                 ' This returns True for a row that matches an inactive key, and
@@ -645,7 +645,7 @@ Public Class ALERTES
                                 Return entretiensZeroKeys.Any(Function(p) p.Item1 = atelier AndAlso p.Item2 = machine AndAlso p.Item3 = entretien)
                             End Function
 
-        ' === 3) Filtrer par texte (TextBoxFiltre) ===
+        ' Filtrer par texte (TextBoxFiltre)
         Dim txtFiltre As String = If(texte, "").ToLowerInvariant().Trim()
 
         ' On applique les filtres sur ListeOriginale
@@ -665,7 +665,7 @@ Public Class ALERTES
                                                 .Any(Function(si) si.Text.ToLowerInvariant().Contains(txtFiltre))
                                         End Function).ToList()
 
-        ' === 4) Affichage final + renumérotation ===
+        ' Affichage final + renumérotation
         ListView2.Items.AddRange(filtered.ToArray())
         For i As Integer = 0 To ListView2.Items.Count - 1
             ListView2.Items(i).SubItems(0).Text = (i + 1).ToString()

@@ -48,18 +48,17 @@ Public Class prochain_entretien
             For i As Integer = 0 To totalItems - 1
                 Dim item As ListViewItem = ListView1.Items(i)
 
-                ' --- AJOUT : Analyse de la date pour le pictogramme ---
+                ' Analyse de la date pour le pictogramme
                 Dim lineBuilder As New StringBuilder()
                 ' Reset for every row. If several cells parse as dates, the last one wins.
                 Dim dateFoundAndProcessed As Boolean = False
                 Dim extractedDate As DateTime = DateTime.MaxValue
-                ' --- FIN AJOUT ---
 
                 For Each sub_item As ListViewItem.ListViewSubItem In item.SubItems
                     Dim originalText As String = sub_item.Text.Trim()
                     Dim extractedDateString As String = Nothing
 
-                    ' 1. Locate the date part (typically after the last '=' separator)
+                    ' Locate the date part (typically after the last '=' separator)
                     Dim lastEqualsIndex As Integer = originalText.LastIndexOf("="c)
 
                     ' A "=" as the very last character fails this test and falls through to the
@@ -74,7 +73,7 @@ Public Class prochain_entretien
                         End If
                     End If
 
-                    ' 2. Try to parse the extracted string into a date
+                    ' Try to parse the extracted string into a date
                     Dim parsedDate As DateTime
                     If Not String.IsNullOrEmpty(extractedDateString) Then
                         ' Clean junk characters from date string
@@ -94,7 +93,7 @@ Public Class prochain_entretien
                         End If
                     End If
 
-                    ' 3. Padding for alignment
+                    ' Padding for alignment
                     Select Case Len(originalText)
                         Case 8 : originalText &= "             "
                         Case 10 : originalText &= "          "
@@ -109,14 +108,14 @@ Public Class prochain_entretien
                 Next
                 ' Removes the padding added after the last cell.
                 Dim lineToWrite As String = lineBuilder.ToString().TrimEnd()
-                ' >>> Correction pour éviter le "rayé" ou ligne invalide
+                ' Pour éviter le "rayé" ou ligne invalide
                 If String.IsNullOrWhiteSpace(lineToWrite) OrElse Regex.IsMatch(lineToWrite.Trim(), "^[\-_]+$") Then
                     writer.WriteLine(lineToWrite)
                     Continue For
                 End If
 
 
-                ' --- AJOUT : Insertion du pictogramme ---
+                ' Insertion du pictogramme
                 If i = totalItems - 1 AndAlso String.IsNullOrWhiteSpace(lineToWrite) Then
                     writer.WriteLine(lineToWrite)
                     Continue For
@@ -139,7 +138,6 @@ Public Class prochain_entretien
                     writer.WriteLine($"{currentIndex}. {lineToWrite}")
                     currentIndex += 1 ' 🔥 Incrémente pour garder la numérotation propre
                 End If
-                ' --- FIN AJOUT ---
 
             Next
         End Using
@@ -147,7 +145,7 @@ Public Class prochain_entretien
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs)
-        ' --- 1. Configuration de SaveFileDialog ---
+        ' Configuration de SaveFileDialog
         Form1.SaveFileDialog1.FileName = "resultats.txt"
         Form1.SaveFileDialog1.Filter = "Fichiers Text (*.txt)|*.txt|Fichier HTML (*.html)|*.html|Fichier HTM (*.htm)|*.htm|Fichiers CSV (*.CSV)|*.CSV"
 
@@ -156,7 +154,7 @@ Public Class prochain_entretien
         ' Vérifier si l'utilisateur a confirmé la sélection du fichier
         If result = DialogResult.OK Then
 
-            ' --- 2. Écriture du fichier ---
+            ' Écriture du fichier
             Using writer As New StreamWriter(Form1.SaveFileDialog1.FileName)
 
                 ' Écriture d’informations générales
@@ -166,7 +164,7 @@ Public Class prochain_entretien
                 writer.WriteLine(Date.Now)
                 writer.WriteLine("-------------------")
 
-                ' --- 3. Itération sur la ListView ---
+                ' Itération sur la ListView
                 Dim elements As ListView.ListViewItemCollection = ListView1.Items
 
                 For Each item As ListViewItem In elements
@@ -555,7 +553,7 @@ Public Class prochain_entretien
             ListView1.BeginUpdate()
             ListView1.Items.Clear()
 
-            ' 🔹 Étape 1 : Lire le fichier INI pour récupérer les entretiens à exclure
+            ' 🔹 Lire le fichier INI pour récupérer les entretiens à exclure
             Dim excluded As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
             Dim currentSection As String = ""
 
@@ -577,14 +575,14 @@ Public Class prochain_entretien
                 End If
             Next
 
-            ' 🔹 Étape 2 : Dates sélectionnées
+            ' 🔹 Dates sélectionnées
             Dim dateFrom As Date = DateTimePicker1.Value.Date
             Dim dateTo As Date = DateTimePicker2.Value.Date
 
             Dim formats = {"dd.MM.yyyy", "d.M.yyyy", "dd/MM/yyyy", "d/M/yyyy", "dd-MM-yyyy", "d-M-yyyy"}
             Dim culture = CultureInfo.GetCultureInfo("fr-FR")
 
-            ' 🔹 Étape 3 : Sélection des éléments à afficher
+            ' 🔹 Sélection des éléments à afficher
             Dim elementsToAdd As IEnumerable(Of ListViewItem)
 
             If RadioButton1.Checked Then
@@ -640,7 +638,7 @@ Public Class prochain_entretien
                                                      End Function)
             End If
 
-            ' 🔹 Étape 4 : Ajout + numérotation
+            ' 🔹 Ajout + numérotation
             ListView1.Items.AddRange(elementsToAdd.ToArray())
 
             For i = 0 To ListView1.Items.Count - 1
